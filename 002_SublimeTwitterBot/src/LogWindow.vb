@@ -1,0 +1,66 @@
+Public Class LogWindow
+
+    Private Sub LogWindow_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Every close request is cancelled, whatever its reason, so closing never disposes this
+        ' window.
+        e.Cancel = True
+    End Sub
+
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+        Logs.Clear()
+    End Sub
+
+    Private Sub LogWindow_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+
+    End Sub
+
+    Sub Append(ByVal Details As String, Optional clrColor As String = "Black")
+
+        SyncLock Me
+
+            Dim parsedtext As String = ""
+            Dim themessage As String = "[" + Date.Now.ToLongTimeString + "] " + Details
+
+            parsedtext = themessage
+
+            ' Names are matched case-sensitively; any other name keeps the current selection
+            ' colour.
+            If clrColor = "Black" Then
+                Logs.SelectionColor = Color.Black
+            ElseIf clrColor = "Red" Then
+                Logs.SelectionColor = Color.Red
+            ElseIf clrColor = "Blue" Then
+                Logs.SelectionColor = Color.Blue
+            ElseIf clrColor = "Green" Then
+                Logs.SelectionColor = Color.Green
+            ElseIf clrColor = "Gray" Then
+                Logs.SelectionColor = Color.Gray
+            End If
+
+
+            ' No line break is added, so Details must end with one.
+            Logs.AppendText(parsedtext)
+            Logs.SelectionColor = Color.Black
+
+        End SyncLock
+
+    End Sub
+
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        Try
+            ' An out-of-range zoom throws and is ignored, leaving the zoom unchanged.
+            Logs.ZoomFactor += 0.2
+        Catch
+
+        End Try
+    End Sub
+
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Try
+            Logs.ZoomFactor -= 0.2
+        Catch
+
+        End Try
+    End Sub
+End Class
