@@ -130,7 +130,8 @@ namespace App.Core {
 			while (true) {
 				glowPosition += 0.01f;
 				if (glowPosition >= 1) glowPosition = -1;
-				Invalidate();
+				// Repainting is asked for on the control's own thread: Mono's Invalidate is not thread-safe.
+				if (IsHandleCreated) BeginInvoke(new MethodInvoker(Invalidate));
 				Thread.Sleep(10);
 			}
 		}
