@@ -15,6 +15,11 @@ Partial Public Class testForm
         AddHandler FirstButton.Click, AddressOf FirstButton_Click
     End Sub
 
+    Private Sub FirstButton_Click(sender As Object, e As EventArgs)
+        LogWindow.Show()
+        LogWindow.Append(LogTextBox.Text & vbCrLf)
+    End Sub
+
     Private Sub testForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         tList.Add("b")
         tList.Add("c")
