@@ -208,6 +208,7 @@ namespace Scraper
         {
             _currentProject = project;
             facebookList.ItemsSource = FacebookResults;
+            googleplusList.ItemsSource = _currentProject.GooglePlusResults;
             projectLabel.Text = project.Keyword;
 
             youtubeurlBox.Text = project.YoutubeURL;
@@ -1056,7 +1057,7 @@ namespace Scraper
                 TextWriter textWriter = new StreamWriter(filePath);
                 var csv = new CsvWriter(textWriter);
                 csv.Configuration.RegisterClassMap<VideoResultMap>();
-                csv.WriteRecords(_currentProject.YoutubeResults);
+                csv.WriteRecords(_currentProject.FacebookResults);
                 textWriter.Flush();
                 textWriter.Close();
             }
