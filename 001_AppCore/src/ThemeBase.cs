@@ -19,7 +19,6 @@ namespace App.Core {
 			set {
 				isTransparent = value;
 				SetStyle(ControlStyles.SupportsTransparentBackColor, value);
-				Invalidate();
 			}
 		}
 

@@ -46,8 +46,18 @@ namespace MahApps.Metro.Controls
 
         public Flyout()
         {
-            Visibility = Visibility.Collapsed;
+            var header = new FrameworkElementFactory(typeof(ContentPresenter));
+            header.SetValue(ContentPresenter.ContentSourceProperty, "Header");
+            header.SetValue(DockPanel.DockProperty, System.Windows.Controls.Dock.Top);
+            var panel = new FrameworkElementFactory(typeof(DockPanel));
+            panel.AppendChild(header);
+            panel.AppendChild(new FrameworkElementFactory(typeof(ContentPresenter)));
+            var border = new FrameworkElementFactory(typeof(Border));
+            border.SetValue(Border.BackgroundProperty, new TemplateBindingExtension(BackgroundProperty));
+            border.AppendChild(panel);
+            Template = new ControlTemplate(typeof(Flyout)) { VisualTree = border };
             Background = SystemColors.ControlBrush;
+            Visibility = Visibility.Collapsed;
             Dock(Position);
         }
 
