@@ -52,9 +52,7 @@ namespace App.Core {
 		}
 
 		protected void DrawGradient(Color first, Color second, int x, int y, int width, int height, float angle = 90) {
-			if (width <= 0 || height <= 0) return;
-			using (var brush = new LinearGradientBrush(new Rectangle(x, y, width, height), first, second, angle))
-				Canvas.FillRectangle(brush, x, y, width, height);
+			DrawGradient(new ColorBlend { Colors = new[] { first, second }, Positions = new[] { 0f, 1f } }, x, y, width, height, angle);
 		}
 
 		protected void DrawGradient(ColorBlend blend, int x, int y, int width, int height, float angle = 90) {
