@@ -51,18 +51,22 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub LogWindowButtonsClearAndZoomAndClosingIsCancelled()
-        Dim window As New LogWindow()
-        window.Show()
-        window.Append("line" & vbLf)
-        window.Button2.PerformClick()
-        Assert.Equal(1.2F, window.Logs.ZoomFactor, 3)
-        window.Button3.PerformClick()
-        Assert.Equal(1.0F, window.Logs.ZoomFactor, 3)
-        window.Button1.PerformClick()
-        Assert.Equal("", window.Logs.Text)
-        window.Close()
-        Assert.False(window.IsDisposed)
-        Assert.True(window.Visible)
+    Public Sub LogWindowButtonsClearAndZoomAndTheUsersCloseHides()
+        Using window As New LogWindow()
+            window.Show()
+            window.Append("line" & vbLf)
+            window.Button2.PerformClick()
+            Assert.Equal(1.2F, window.Logs.ZoomFactor, 3)
+            window.Button3.PerformClick()
+            Assert.Equal(1.0F, window.Logs.ZoomFactor, 3)
+            window.Button1.PerformClick()
+            Assert.Equal("", window.Logs.Text)
+            window.Close()
+            Assert.False(window.IsDisposed)
+            Assert.False(window.Visible)
+            Dim shutdown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+            GetType(Form).GetMethod("OnFormClosing", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(window, {shutdown})
+            Assert.False(shutdown.Cancel)
+        End Using
     End Sub
 End Class

@@ -1,9 +1,12 @@
 Public Class LogWindow
 
     Private Sub LogWindow_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Every close request is cancelled, whatever its reason, so closing never disposes this
-        ' window.
-        e.Cancel = True
+        ' The user's close only hides this window, so it is not disposed and keeps its logs. Any
+        ' other close request, such as the application's exit or a shutdown, goes ahead.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
@@ -23,8 +26,9 @@ Public Class LogWindow
 
             parsedtext = themessage
 
-            ' Names are matched case-sensitively; any other name keeps the current selection
-            ' colour.
+            ' The colour is set at the end of the log, where the text goes, not on the user's
+            ' selection. Names are matched case-sensitively; any other name keeps the colour there.
+            Logs.Select(Logs.TextLength, 0)
             If clrColor = "Black" Then
                 Logs.SelectionColor = Color.Black
             ElseIf clrColor = "Red" Then
