@@ -195,9 +195,15 @@ namespace Scraper
             var deserializer = new XmlSerializer(typeof (Project));
             TextReader textReader = new StreamReader(filePath);
 
-            var p = (Project) deserializer.Deserialize(textReader);
-
-            textReader.Close();
+            Project p;
+            try
+            {
+                p = (Project) deserializer.Deserialize(textReader);
+            }
+            finally
+            {
+                textReader.Close();
+            }
             // Name always comes from the file, so renaming the file renames the project.
             p.Name = project;
 
@@ -482,11 +488,16 @@ namespace Scraper
         private void MailButtonClick(object sender, RoutedEventArgs e)
         {
 
-            // Recipients, username, password and the saved video URL are required. The server and
-            // port may be blank, and SendMail then falls back to its defaults.
-            if (mailBox.Text == string.Empty || mailPasswordBox.Text == string.Empty || mailUsernameBox.Text == string.Empty || _currentProject.YoutubeURL==string.Empty)
+            // Recipients, username, password and the saved video URL are required, and the URL must
+            // hold the video id after '='. The server and port may be blank, and SendMail then falls
+            // back to its defaults.
+            if (mailBox.Text == string.Empty || mailPasswordBox.Text == string.Empty || mailUsernameBox.Text == string.Empty || string.IsNullOrEmpty(_currentProject.YoutubeURL))
             {
                 UpdateStatus("Please fill out all the fields!");
+            }
+            else if (!_currentProject.YoutubeURL.Contains("="))
+            {
+                UpdateStatus("That's not a valid URL.");
             }
             else
             {
@@ -543,13 +554,13 @@ namespace Scraper
                 if (address.Contains(","))
                     address = address.Split(',')[0];
 
-                // The sender address is the username half of the stored login.
-                var message = new MailMessage(_currentProject.MAILogin.Value.Split('|')[0], address, _currentProject.MAILKeyword.Value, body){IsBodyHtml = true};
-
 
 
                 try
                 {
+                    // The sender address is the username half of the stored login. A line that is
+                    // not an address, such as a CSV header row, fails here like a failed send.
+                    var message = new MailMessage(_currentProject.MAILogin.Value.Split('|')[0], address, _currentProject.MAILKeyword.Value, body){IsBodyHtml = true};
                     SendMail(message);
 
                 }
@@ -1457,7 +1468,7 @@ namespace Scraper
             // Host and port come from "host|port". An empty part falls back to smtp.googlemail.com
             // and 587, and SSL is always on. A non-numeric port makes int.Parse throw, which
             // sendTheMails catches.
-            var smtp = new SmtpClient
+            using (var smtp = new SmtpClient
             {
                 Host = _currentProject.MAILServer.Value.Split('|')[0] != string.Empty? _currentProject.MAILServer.Value.Split('|')[0] : "smtp.googlemail.com",
                 Port = _currentProject.MAILServer.Value.Split('|')[1] != string.Empty ? int.Parse(_currentProject.MAILServer.Value.Split('|')[1]) : 587,
@@ -1465,8 +1476,8 @@ namespace Scraper
                 DeliveryMethod = SmtpDeliveryMethod.Network, EnableSsl = true,
                 Credentials = new NetworkCredential(_currentProject.MAILogin.Value.Split('|')[0],
                     _currentProject.MAILogin.Value.Split('|')[1])
-            };
-            smtp.Send(Message);
+            })
+                smtp.Send(Message);
         }
 
         private void ResetButtonClick(object sender, RoutedEventArgs e)
