@@ -100,8 +100,8 @@ namespace App.Core
 			this.BorderAlpha = 255;
 			this.ToggleMode = GlowLabel.ToggleMode2.Off;
 			this.UseCompatibleTextRendering = true;
-			this.GlowTimer.Interval = (double)this.animationInterval;
-			this.UnGlowTimer.Interval = (double)this.animationInterval;
+			this.GlowTimer.Interval = this.animationInterval;
+			this.UnGlowTimer.Interval = this.animationInterval;
 		}
 
 		private System.Timers.Timer GlowTimer
@@ -175,15 +175,15 @@ namespace App.Core
 
 			get
 			{
-				this.GlowTimer.Interval = (double)this.animationInterval;
-				this.UnGlowTimer.Interval = (double)this.animationInterval;
+				this.GlowTimer.Interval = this.animationInterval;
+				this.UnGlowTimer.Interval = this.animationInterval;
 				return this.animationInterval;
 			}
 			set
 			{
 				this.animationInterval = value;
-				this.GlowTimer.Interval = (double)this.animationInterval;
-				this.UnGlowTimer.Interval = (double)this.animationInterval;
+				this.GlowTimer.Interval = this.animationInterval;
+				this.UnGlowTimer.Interval = this.animationInterval;
 				if (base.DesignMode)
 				{
 					this.Invalidate();
@@ -266,8 +266,7 @@ namespace App.Core
 			get
 			{
 				this.Invalidate();
-                string result = null;
-				return result;
+				return null;
 			}
 			set
 			{
@@ -572,9 +571,7 @@ namespace App.Core
 				}
 				if (this.Checked)
 				{
-					Pen dotPen = new Pen(new SolidBrush(Color.FromArgb(255, Color.Black)));
 					graphics.FillEllipse(Brushes.White, checked(this.Width - 15), 8, 5, 5);
-					dotPen.Dispose();
 					if (this.secondaryEffect == GlowLabel.EffectKind.Static)
 					{
 						this.DrawOutlinedText(this.caption, graphics, this.foreBrush, new SolidBrush(this.textColor), 3);
@@ -613,7 +610,7 @@ namespace App.Core
 			for (int ring = 0; ring < ringCount; ring++)
 			{
 				int inset = 4 - ring;
-				Pen ringPen = new Pen(new SolidBrush(Color.FromArgb(checked(ringAlphas[ring] + this.glowAlphaOffset), this.glowColor)), (float)this.glowPenWidth);
+				Pen ringPen = new Pen(new SolidBrush(Color.FromArgb(checked(ringAlphas[ring] + this.glowAlphaOffset), this.glowColor)), this.glowPenWidth);
 				this.DrawRoundedRectangle(graphics, ringPen, inset, inset, checked(this.Width - 2 * inset), checked(this.Height - 2 * inset), this.cornerRadius, this.roundedFill, false);
 			}
 			return null;
@@ -634,7 +631,6 @@ namespace App.Core
 				graphicsPath.AddArc(x, y, radius, radius, 180f, 90f);
 				graphicsPath.CloseFigure();
 				graphics.DrawPath(pen, graphicsPath);
-				object result = null;
 				if (fill)
 				{
 					SolidBrush solidBrush = new SolidBrush(pen.Color);
@@ -642,12 +638,12 @@ namespace App.Core
 				}
 				if (gradient)
 				{
-					RectangleF rect = new RectangleF(0f, 0f, (float)this.Width, (float)(this.Height + this.gradientOffset));
+					RectangleF rect = new RectangleF(0f, 0f, this.Width, this.Height + this.gradientOffset);
 					LinearGradientBrush brush = new LinearGradientBrush(rect, Color.FromArgb(this.borderAlpha, this.borderColor), Color.FromArgb(this.borderAlpha, this.gradientEndColor), this.gradientMode);
 					graphics.FillPath(brush, graphicsPath);
 				}
 				graphicsPath.Dispose();
-				return result;
+				return null;
 			}
 		}
 
@@ -669,7 +665,7 @@ namespace App.Core
             {
                 for (int i = 1; i <= outlineSize; i++)
                 {
-                    Pen pen = new Pen(Color.FromArgb(30, outlineBrush.Color), (float)i);
+                    Pen pen = new Pen(Color.FromArgb(30, outlineBrush.Color), i);
                     pen.LineJoin = LineJoin.Round;
                     graphics.DrawPath(pen, graphicsPath);
                     pen.Dispose();

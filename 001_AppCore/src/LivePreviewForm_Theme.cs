@@ -144,7 +144,7 @@ namespace App.Core {
 			if (fillWidth != 0) {
 				Canvas.SetClip(new Rectangle(3, 3, fillWidth - 6, Height - 6));
 				Canvas.FillRectangle(new SolidBrush(Color.FromArgb(128, 0, 255)), 0, 0, fillWidth, Height);
-				DrawGradient(glowBlend, (int)Math.Round((double)(glowPosition * fillWidth)), 0, fillWidth, Height, 0);
+				DrawGradient(glowBlend, (int)Math.Round(glowPosition * fillWidth), 0, fillWidth, Height, 0);
 				DrawBorders(new Pen(Color.FromArgb(15, Color.White)), 3, 3, fillWidth - 6, Height - 6);
 				Canvas.FillRectangle(new SolidBrush(Color.FromArgb(13, Color.White)), 3, 3, Width - 6, 5);
 				Canvas.ResetClip();
