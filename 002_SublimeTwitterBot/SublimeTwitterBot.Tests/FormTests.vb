@@ -10,7 +10,7 @@ Public Class FormTests
     Public Sub Button1ShowsTheLogWindowWithTheLogText()
         Using form = ShownTestForm()
             form.LogTextBox.Text = "first line"
-            form.FirstButton.PerformClick()
+            form.ShowLogButton.PerformClick()
             Dim window = Sublime_Twitter_Bot.My.MyProject.Forms.LogWindow
             Assert.True(window.Visible)
             Assert.Matches("^\[.+\] first line\r?\n$", window.Logs.Text)
@@ -55,11 +55,11 @@ Public Class FormTests
         Using window As New LogWindow()
             window.Show()
             window.Append("line" & vbLf)
-            window.Button2.PerformClick()
+            window.ZoomInButton.PerformClick()
             Assert.Equal(1.2F, window.Logs.ZoomFactor, 3)
-            window.Button3.PerformClick()
+            window.ZoomOutButton.PerformClick()
             Assert.Equal(1.0F, window.Logs.ZoomFactor, 3)
-            window.Button1.PerformClick()
+            window.ClearLogsButton.PerformClick()
             Assert.Equal("", window.Logs.Text)
             window.Close()
             Assert.False(window.IsDisposed)

@@ -23,47 +23,47 @@ Partial Class LogWindow
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.Button1 = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
-        Me.Button3 = New System.Windows.Forms.Button()
+        Me.ClearLogsButton = New System.Windows.Forms.Button()
+        Me.ZoomInButton = New System.Windows.Forms.Button()
+        Me.ZoomOutButton = New System.Windows.Forms.Button()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.Logs = New System.Windows.Forms.RichTextBox()
         Me.SuspendLayout()
         '
-        'Button1
+        'ClearLogsButton
         '
-        Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.Button1.Location = New System.Drawing.Point(356, 244)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(110, 23)
-        Me.Button1.TabIndex = 1
-        Me.Button1.Text = "Clear Logs"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.ClearLogsButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ClearLogsButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.ClearLogsButton.Location = New System.Drawing.Point(356, 244)
+        Me.ClearLogsButton.Name = "Button1"
+        Me.ClearLogsButton.Size = New System.Drawing.Size(110, 23)
+        Me.ClearLogsButton.TabIndex = 1
+        Me.ClearLogsButton.Text = "Clear Logs"
+        Me.ClearLogsButton.UseVisualStyleBackColor = True
         '
-        'Button2
+        'ZoomInButton
         '
-        Me.Button2.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.Button2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button2.Location = New System.Drawing.Point(16, 244)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(23, 23)
-        Me.Button2.TabIndex = 3
-        Me.Button2.Text = "+"
-        Me.ToolTip1.SetToolTip(Me.Button2, "Zoom In")
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.ZoomInButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.ZoomInButton.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ZoomInButton.Location = New System.Drawing.Point(16, 244)
+        Me.ZoomInButton.Name = "Button2"
+        Me.ZoomInButton.Size = New System.Drawing.Size(23, 23)
+        Me.ZoomInButton.TabIndex = 3
+        Me.ZoomInButton.Text = "+"
+        Me.ToolTip1.SetToolTip(Me.ZoomInButton, "Zoom In")
+        Me.ZoomInButton.UseVisualStyleBackColor = True
         '
-        'Button3
+        'ZoomOutButton
         '
-        Me.Button3.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.Button3.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button3.Location = New System.Drawing.Point(45, 244)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(23, 23)
-        Me.Button3.TabIndex = 4
-        Me.Button3.Text = "-"
-        Me.ToolTip1.SetToolTip(Me.Button3, "Zoom Out")
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.ZoomOutButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.ZoomOutButton.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ZoomOutButton.Location = New System.Drawing.Point(45, 244)
+        Me.ZoomOutButton.Name = "Button3"
+        Me.ZoomOutButton.Size = New System.Drawing.Size(23, 23)
+        Me.ZoomOutButton.TabIndex = 4
+        Me.ZoomOutButton.Text = "-"
+        Me.ToolTip1.SetToolTip(Me.ZoomOutButton, "Zoom Out")
+        Me.ZoomOutButton.UseVisualStyleBackColor = True
         '
         'Logs
         '
@@ -86,9 +86,9 @@ Partial Class LogWindow
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(478, 271)
         Me.Controls.Add(Me.Logs)
-        Me.Controls.Add(Me.Button3)
-        Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.ZoomOutButton)
+        Me.Controls.Add(Me.ZoomInButton)
+        Me.Controls.Add(Me.ClearLogsButton)
         Me.Name = "LogWindow"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
@@ -97,9 +97,9 @@ Partial Class LogWindow
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents ClearLogsButton As System.Windows.Forms.Button
+    Friend WithEvents ZoomInButton As System.Windows.Forms.Button
+    Friend WithEvents ZoomOutButton As System.Windows.Forms.Button
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents Logs As System.Windows.Forms.RichTextBox
 End Class

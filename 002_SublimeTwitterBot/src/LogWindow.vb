@@ -9,7 +9,7 @@ Public Class LogWindow
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+    Private Sub ClearLogsButton_Click(sender As System.Object, e As System.EventArgs) Handles ClearLogsButton.Click
         Logs.Clear()
     End Sub
 
@@ -21,10 +21,7 @@ Public Class LogWindow
 
         SyncLock Me
 
-            Dim parsedtext As String = ""
-            Dim themessage As String = "[" + Date.Now.ToLongTimeString + "] " + Details
-
-            parsedtext = themessage
+            Dim parsedtext As String = "[" + Date.Now.ToLongTimeString + "] " + Details
 
             ' The colour is set at the end of the log, where the text goes, not on the user's
             ' selection. Names are matched case-sensitively; any other name keeps the colour there.
@@ -51,7 +48,7 @@ Public Class LogWindow
     End Sub
 
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub ZoomInButton_Click(sender As Object, e As EventArgs) Handles ZoomInButton.Click
         Try
             ' An out-of-range zoom throws and is ignored, leaving the zoom unchanged.
             Logs.ZoomFactor += 0.2
@@ -60,7 +57,7 @@ Public Class LogWindow
         End Try
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub ZoomOutButton_Click(sender As Object, e As EventArgs) Handles ZoomOutButton.Click
         Try
             Logs.ZoomFactor -= 0.2
         Catch

@@ -23,7 +23,7 @@ Partial Class testForm
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
-        Me.FirstButton = New System.Windows.Forms.Button()
+        Me.ShowLogButton = New System.Windows.Forms.Button()
         Me.LogTextBox = New System.Windows.Forms.TextBox()
         Me.SecondTextBox = New System.Windows.Forms.TextBox()
         Me.ResultsGrid = New System.Windows.Forms.DataGridView()
@@ -35,14 +35,14 @@ Partial Class testForm
         CType(Me.ResultsGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'FirstButton
+        'ShowLogButton
         '
-        Me.FirstButton.Location = New System.Drawing.Point(23, 208)
-        Me.FirstButton.Name = "Button1"
-        Me.FirstButton.Size = New System.Drawing.Size(75, 23)
-        Me.FirstButton.TabIndex = 0
-        Me.FirstButton.Text = "Button1"
-        Me.FirstButton.UseVisualStyleBackColor = True
+        Me.ShowLogButton.Location = New System.Drawing.Point(23, 208)
+        Me.ShowLogButton.Name = "Button1"
+        Me.ShowLogButton.Size = New System.Drawing.Size(75, 23)
+        Me.ShowLogButton.TabIndex = 0
+        Me.ShowLogButton.Text = "Button1"
+        Me.ShowLogButton.UseVisualStyleBackColor = True
         '
         'LogTextBox
         '
@@ -128,7 +128,7 @@ Partial Class testForm
         Me.Controls.Add(Me.ResultsGrid)
         Me.Controls.Add(Me.SecondTextBox)
         Me.Controls.Add(Me.LogTextBox)
-        Me.Controls.Add(Me.FirstButton)
+        Me.Controls.Add(Me.ShowLogButton)
         Me.Name = "testForm"
         Me.Text = "testForm"
         CType(Me.ResultsGrid, System.ComponentModel.ISupportInitialize).EndInit()
@@ -136,7 +136,7 @@ Partial Class testForm
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents FirstButton As System.Windows.Forms.Button
+    Friend WithEvents ShowLogButton As System.Windows.Forms.Button
     Friend WithEvents LogTextBox As System.Windows.Forms.TextBox
     Friend WithEvents SecondTextBox As System.Windows.Forms.TextBox
     Friend WithEvents ResultsGrid As System.Windows.Forms.DataGridView

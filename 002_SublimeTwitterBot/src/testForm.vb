@@ -12,10 +12,10 @@ Partial Public Class testForm
 
     Public Sub New()
         InitializeComponent()
-        AddHandler FirstButton.Click, AddressOf FirstButton_Click
+        AddHandler ShowLogButton.Click, AddressOf ShowLogButton_Click
     End Sub
 
-    Private Sub FirstButton_Click(sender As Object, e As EventArgs)
+    Private Sub ShowLogButton_Click(sender As Object, e As EventArgs)
         LogWindow.Show()
         LogWindow.Append(LogTextBox.Text & vbCrLf)
     End Sub
