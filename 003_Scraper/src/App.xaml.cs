@@ -3,7 +3,6 @@ using System.Windows;
 using Scraper;
 using System.Threading.Tasks;
 using NBug.Enums;
-using NBNvs = NBug.Settings;
 
 namespace Scraper
 {
@@ -18,7 +17,7 @@ namespace Scraper
             AppDomain.CurrentDomain.UnhandledException += new UnhandledExceptionEventHandler(NBug.Handler.UnhandledException);
             Current.DispatcherUnhandledException += new System.Windows.Threading.DispatcherUnhandledExceptionEventHandler(NBug.Handler.DispatcherUnhandledException);
             TaskScheduler.UnobservedTaskException += new EventHandler<UnobservedTaskExceptionEventArgs>(NBug.Handler.UnobservedTaskException);
-            NBNvs.UIMode = UIMode.Full;
+            NBug.Settings.UIMode = UIMode.Full;
         }
     }
 }

@@ -134,7 +134,7 @@ namespace Scraper
                 // Splitting on both '\r' and '\n' with RemoveEmptyEntries gives one URL per
                 // non-blank line, whatever the line ending.
                 var list = Properties.Resources.ping_list.Split(Environment.NewLine.ToCharArray(),
-                    StringSplitOptions.RemoveEmptyEntries).ToList().Select(var => new Url(var)).ToList();
+                    StringSplitOptions.RemoveEmptyEntries).Select(line => new Url(line)).ToList();
 
                 // If the resource has no entries, pingList is left unset and the label shows
                 // "0/0".
@@ -527,7 +527,7 @@ namespace Scraper
         {
             // Splitting with StringSplitOptions.None keeps blank lines; they are skipped in the
             // loop but still counted below.
-            var addresses = _currentProject.MAILList.Value.Split(new[] { "\r\n", "\n" }, StringSplitOptions.None); ;
+            var addresses = _currentProject.MAILList.Value.Split(new[] { "\r\n", "\n" }, StringSplitOptions.None);
 
             // The video id is the text after the first '=' of YoutubeURL. For example,
             // "watch?v=abc" gives "abc" for the embed src.
@@ -641,11 +641,11 @@ namespace Scraper
 
             path = Path.Combine(path, "Projects", project.Name + ".xml");
 
-            var deserializer = new XmlSerializer(typeof(Project));
+            var serializer = new XmlSerializer(typeof(Project));
             TextWriter textWriter = new StreamWriter(path);
 
 
-            deserializer.Serialize(textWriter, project);
+            serializer.Serialize(textWriter, project);
 
             textWriter.Close();
 
@@ -839,7 +839,7 @@ namespace Scraper
             // The start date must be set. A cleared startPicker makes this cast throw before
             // anything is written.
             _currentProject.StarTime = (DateTime)startPicker.SelectedDate;
-            if (endPicker.SelectedDate != null) _currentProject.EndTime = (DateTime)endPicker.SelectedDate; ;
+            if (endPicker.SelectedDate != null) _currentProject.EndTime = (DateTime)endPicker.SelectedDate;
 
 
             // Serialize also reloads Projects from disk, so the list now holds fresh instances.
@@ -956,11 +956,9 @@ namespace Scraper
                         originalSource = VisualTreeHelper.GetParent(originalSource))
                     if (originalSource is ListViewItem)
                     {
-                        var result =
-                            ((ListViewItem)originalSource).Content;
                         var listViewItem = (ListViewItem)originalSource;
                         listViewItem.Background = Brushes.Purple;
-                        var scrapResult = (ScrapResult)result;
+                        var scrapResult = (ScrapResult)listViewItem.Content;
                         // Only the first matching item is opened, and it is marked as clicked.
                         scrapResult.IsClicked = true;
                         OpenWebUrl(scrapResult.Url);
@@ -1033,7 +1031,7 @@ namespace Scraper
 
             // Split always returns at least one element, so this check always passes and the
             // e-mail CSV is always written, even from an empty box.
-            var addresses = mailBox.Text.Split(new[] { "\r\n", "\n" }, StringSplitOptions.None); ;
+            var addresses = mailBox.Text.Split(new[] { "\r\n", "\n" }, StringSplitOptions.None);
 
 
             if (addresses.Any())
@@ -1199,11 +1197,9 @@ namespace Scraper
                         originalSource = VisualTreeHelper.GetParent(originalSource))
                     if (originalSource is ListViewItem)
                     {
-                        var result =
-                            ((ListViewItem)originalSource).Content;
                         var listViewItem = (ListViewItem)originalSource;
                         listViewItem.Background = Brushes.Purple;
-                        var scrapResult = (ScrapResult)result;
+                        var scrapResult = (ScrapResult)listViewItem.Content;
                         scrapResult.IsClicked = true;
                         OpenWebUrl(scrapResult.Url);
                         break;
